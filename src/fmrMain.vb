@@ -100,6 +100,7 @@ Public Class fmrMain
         Dim iSuccessCount As Integer = 0
         Dim iFailCount As Integer = 0
         Dim iSkippedCount As Integer = 0
+        Dim sUsedOutputFiles As New List(Of String)  'outputs already taken in this batch
 
         LOG("===== BATCH STARTED - " & iTotalFileCount.ToString() & " file(s) =====")
 
@@ -129,6 +130,10 @@ Public Class fmrMain
                 End If
 
                 Dim sOutputFile As String = BuildOutputPath(sSourceFile)
+                ' Sources that differ only in extension map to the same .mov or .avi, so a later one keeps
+                ' its source extension in the name. Example: a.mp4 then a.avi give a.mov and a.avi.mov.
+                If sUsedOutputFiles.Contains(sOutputFile.ToLower()) Then sOutputFile = sOutputFile.Insert(sOutputFile.Length - Path.GetExtension(sOutputFile).Length, Path.GetExtension(sSourceFile))
+                sUsedOutputFiles.Add(sOutputFile.ToLower())
 
                 'make the output folder if it doesn't exist
                 Try

@@ -62,6 +62,9 @@ Public Class fmrMainTests
             RunBatch(sClip)
             Assert.Matches("^" & opt.Item2 & ",(argb|rgba|bgra)$", Probe(Converted("a.mov"), "codec_name,pix_fmt"))
         Next
+        ' Sources that differ only in extension keep an output each.
+        RunBatch(sClip, Clip("a.avi"))
+        Assert.Equal("ffv1", Probe(Converted("a.avi.mov"), "codec_name"))
         frm.rbtnNoTransparency.Checked = True
         Assert.True(frm.cbQuality.Enabled)
     End Sub
