@@ -127,6 +127,11 @@ Public Class fmrMain
             pSOFS.StartInfo.RedirectStandardError = False
             pSOFS.StartInfo.CreateNoWindow = True 'disable popup window 
             pSOFS.Start() 'start the process
+            'keep the form and the Working.. timer running while it works
+            While Not pSOFS.HasExited
+                Application.DoEvents()
+                System.Threading.Thread.Sleep(100)
+            End While
             pSOFS.WaitForExit() 'wait for it to end
             LOG("Finished")
             ' ExitCode must be read inside the Using block, because it cannot be read once the
