@@ -118,25 +118,25 @@ Public Class fmrMain
 
         LOG("Starting Conversion. This may take some time based on original file size.")
         tmrWorking.Start()
-        Using pSOFS As New Process()
-            pSOFS.StartInfo.FileName = FFMPEGPath
-            pSOFS.StartInfo.Arguments = sArguments
+        Using ffmpegProcess As New Process()
+            ffmpegProcess.StartInfo.FileName = FFMPEGPath
+            ffmpegProcess.StartInfo.Arguments = sArguments
             ' UseShellExecute must be False for CreateNoWindow to take effect.
-            pSOFS.StartInfo.UseShellExecute = False
-            pSOFS.StartInfo.RedirectStandardOutput = False
-            pSOFS.StartInfo.RedirectStandardError = False
-            pSOFS.StartInfo.CreateNoWindow = True 'disable popup window 
-            pSOFS.Start() 'start the process
+            ffmpegProcess.StartInfo.UseShellExecute = False
+            ffmpegProcess.StartInfo.RedirectStandardOutput = False
+            ffmpegProcess.StartInfo.RedirectStandardError = False
+            ffmpegProcess.StartInfo.CreateNoWindow = True 'disable popup window 
+            ffmpegProcess.Start() 'start the process
             'keep the form and the Working.. timer running while it works
-            While Not pSOFS.HasExited
+            While Not ffmpegProcess.HasExited
                 Application.DoEvents()
                 System.Threading.Thread.Sleep(100)
             End While
-            pSOFS.WaitForExit() 'wait for it to end
+            ffmpegProcess.WaitForExit() 'wait for it to end
             LOG("Finished")
             ' ExitCode must be read inside the Using block, because it cannot be read once the
             ' process is disposed.
-            iExitCode = pSOFS.ExitCode
+            iExitCode = ffmpegProcess.ExitCode
         End Using
         tmrWorking.Stop()
         LOG("Exit = " & iExitCode.ToString)
