@@ -201,22 +201,21 @@ Public Class fmrMain
     ''' keeps the same filename so batch conversions are easier to track.
     ''' </summary>
     Private Function BuildOutputPath(ByVal sSourceFileFullPath As String) As String
-        Dim sConversionDir As String = Path.GetDirectoryName(sSourceFileFullPath)
+        Dim sSourceDir As String = Path.GetDirectoryName(sSourceFileFullPath)
         Dim sBaseName As String = Path.GetFileNameWithoutExtension(sSourceFileFullPath)
         Dim sOriginalExt As String = Path.GetExtension(sSourceFileFullPath)
 
-        Dim sOutputFolder As String = Path.Combine(sConversionDir, CONVERTED_FOLDER_NAME)
-        Dim sBaseOutputFileName As String = sBaseName
+        Dim sOutputFolder As String = Path.Combine(sSourceDir, CONVERTED_FOLDER_NAME)
 
         ' Output goes to a Converted subfolder next to the source with the same base name. H.265
         ' keeps the source extension, HAP uses .avi and every other option uses .mov. Example:
         ' C:\clips\a.mp4 with H.265 gives C:\clips\Converted\a.mp4.
         If rbtnNoTransparency.Checked Then
-            Return sOutputFolder & "\" & sBaseOutputFileName & sOriginalExt
+            Return sOutputFolder & "\" & sBaseName & sOriginalExt
         ElseIf rbtnYesTransparency_HAP.Checked Then
-            Return sOutputFolder & "\" & sBaseOutputFileName & ".avi"
+            Return sOutputFolder & "\" & sBaseName & ".avi"
         Else
-            Return sOutputFolder & "\" & sBaseOutputFileName & ".mov"
+            Return sOutputFolder & "\" & sBaseName & ".mov"
         End If
     End Function
 
